@@ -1,5 +1,5 @@
-Imports pelnodexCalculateStructure.clsCalculateStructure
-Imports pelnodexModCommon.modCommon
+Imports cspCalculateStructure.clsCalculateStructure
+Imports cspModCommon.modCommon
 Imports MySql.Data.MySqlClient
 
 
@@ -101,12 +101,14 @@ Public Class frmIRBasic
     End Sub
 
     ''' <summary>
-    ''' The batch form takes the same patient, examination type, date and institution index. This
-    ''' form then closes.
+    ''' The batch form takes the same patient, examination type, date and institution index, and the
+    ''' registry login. This form then closes.
     ''' </summary>
     Private Sub LoadLocal()
-        Dim frm As New frmIRBatch(WJ, Jinchal, Ymd, Saup)
+        Dim frm As New frmIRSend(WJ, Jinchal, Ymd, Saup)
         With frm
+            .IRID = IRID
+            .IRPW = IRPW
             .Show()
         End With
         TheEnd()
