@@ -384,7 +384,7 @@ L0:
 
         SendData += PrefixPipe(Trim(suJumin & ""))
         SendData += PrefixPipe(Trim(Gubun & ""))
-        SendData += PrefixPipe(Trim(Replace(WJ.Wj9, "-", "") & ""))
+        SendData += PrefixPipe(Trim(Replace(HJumin, "-", "") & ""))
 
     End Sub
 
