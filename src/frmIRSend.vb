@@ -35,6 +35,17 @@ Public Class frmIRSend
         ' This removes the single row the designer creates, so the grid starts empty.
         sprSend.Sheets(0).RowCount = 0
     End Sub
+
+    ''' <summary>
+    ''' Opened from the individual form with its patient, examination type, date and institution.
+    ''' </summary>
+    Sub New(WJ As wjtRecord, JinChal As String, Ymd As String, Saup As String)
+        Me.New()
+        Me.WJ = WJ
+        Me.JinChal = JinChal
+        Me.Ymd = Ymd
+        Me.Saup = Saup
+    End Sub
     Private Sub frmIRSend_Load(sender As Object, e As EventArgs) Handles Me.Load
         ListLoad()
         ' The blank page gives the browser a document without starting a send.
@@ -114,7 +125,11 @@ Public Class frmIRSend
                 Case 1
                     Dim usrInfo As String = webBr.Document.GetElementById("otUsrinf").GetAttribute("value")
                     Dim vcnInfo As String = webBr.Document.GetElementById("otVcninf").GetAttribute("value")
-                    UpdateUsrVcnInf(usrInfo, vcnInfo)
+                    ' A saved reply moves the batch on to the next record.
+                    If UpdateUsrVcnInf(usrInfo, vcnInfo) Then
+                        uCnt += 1
+                        SendData()
+                    End If
             End Select
         End If
 
@@ -129,8 +144,9 @@ Public Class frmIRSend
             & " FROM irinfo a, irpckind b " _
             & " WHERE  a.vcncode = b.vcncode  and a.vkind = b.vcntime and sendyon ='N' and gubun <> 'D' "
         dt = My_SELECT(myCon, SQL, WSREC.DBDir)
-        ' On an empty result the grid is left as it is.
+        ' On an empty result the grid is cleared.
         If dt.Rows.Count = 0 Then
+            sprSend.Sheets(0).RowCount = 0
             dt = Nothing
             Exit Sub
         End If
