@@ -1,0 +1,56 @@
+Imports System.Reflection
+Imports cspCalculateStructure.clsCalculateStructure
+Imports FarPoint.Win.Spread
+
+Module ScreenTests
+    ''' <summary>Two unsent rows to list; one sent, one marked D and one with no irpckind name.</summary>
+    Friend Sub AddUnsentRows()
+        Exec("INSERT INTO irpckind VALUES ('V01', '1', 'BCG 1차'), ('V02', '2', 'DTaP 2차')")
+        Exec("INSERT INTO irinfo (chart, pperid, pname, babygubun, hperid, hname, vcncode, vkind, vdate, vaname, sendyon, gubun) VALUES " &
+             "('2001', '0101011234567', '박가', '1', '6001012345678', '박부', 'V01', '1', '20261201', '백신A', 'N', ''), " &
+             "('2002', '2201014123456', '가나', '1', '', '', 'V02', '2', '20261202', '백신B', 'N', ''), " &
+             "('2003', '2201014000001', '다라', '1', '', '', 'V02', '2', '20261203', '백신B', 'Y', ''), " &
+             "('2004', '2201014000002', '마바', '1', '', '', 'V02', '2', '20261204', '백신B', 'N', 'D'), " &
+             "('2005', '2201014000003', '사아', '1', '', '', 'V09', '1', '20261205', '백신C', 'N', '')")
+    End Sub
+
+    Friend Function OpenBatch() As frmIRSend
+        Dim F As New frmIRSend With {.IRID = Settings("IRID"), .IRPW = Settings("IRPW"), .Saup = Settings("Saup")}
+        F.Show()
+        Return F
+    End Function
+
+    Friend Function OpenIndividual(WJ As wjtRecord, Optional IRPW As String = Nothing) As frmIRBasic
+        Dim F As New frmIRBasic With {.WJ = WJ, .Ymd = "20261216", .Jinchal = "01", .YsCode = "Y01", .Chasu = "1", .HmCode = "", .Ilto = "",
+                                      .IRID = Settings("IRID"), .IRPW = If(IRPW, Settings("IRPW")), .Saup = Settings("Saup")}
+        F.Show()
+        Return F
+    End Function
+
+    Friend Function RowText(Sheet As SheetView, Row As Integer) As String
+        Return String.Join("|", Enumerable.Range(0, Sheet.ColumnCount).Select(Function(C) Sheet.Cells(Row, C).Value & ""))
+    End Function
+
+    Public Sub TestBatchListShowsTheUnsentRows()
+        AddUnsentRows()
+        Dim Sheet As SheetView = OpenBatch().sprSend.Sheets(0)
+        Equal(2, Sheet.RowCount, "listed rows")
+        Equal("True|20261201|2001|박가|010101-1234567|1|BCG 1차|백신A|박부|600101-2345678", RowText(Sheet, 0), "first row")
+        Equal("True|20261202|2002|가나|220101-4123456|1|DTaP 2차|백신B||", RowText(Sheet, 1), "second row")
+    End Sub
+
+    Public Sub TestBatchGridChecksAllSortsAndFlips()
+        AddUnsentRows()
+        Dim F As frmIRSend = OpenBatch()
+        Dim Sheet As SheetView = F.sprSend.Sheets(0)
+        Dim Click = Sub(Header As Boolean, Row As Integer, Column As Integer) GetType(frmIRSend).GetMethod("sprSend_CellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {F.sprSend, New CellClickEventArgs(MouseButtons.Left, Header, Row, Column)})
+        Click(False, 0, 0)
+        Click(False, 1, 0)
+        Equal("False|False", Sheet.Cells(0, 0).Value & "|" & Sheet.Cells(1, 0).Value, "ticks after a click on each row's C cell")
+        Click(True, 0, 0)
+        Equal("True|True", Sheet.Cells(0, 0).Value & "|" & Sheet.Cells(1, 0).Value, "ticks after a click on header C")
+        Click(True, 0, 3)
+        Equal("True|20261202|2002|가나|220101-4123456|1|DTaP 2차|백신B||", RowText(Sheet, 0), "first row sorted by name")
+        Equal("2001", Sheet.Cells(1, 0).Tag("chart"), "source row moved with its row")
+    End Sub
+End Module
