@@ -54,3 +54,32 @@ Module ScreenTests
         Equal("2001", Sheet.Cells(1, 0).Tag("chart"), "source row moved with its row")
     End Sub
 End Module
+
+Module IndividualScreenTests
+    Public Sub TestIndividualFormOpenStates()
+        Dim Empty As frmIRBasic = OpenIndividual(Nothing)
+        Check(Not Empty.btnSave.Enabled AndAlso Not Empty.btnPrint.Enabled, "an empty chart disables Save and Print")
+        Dim F As frmIRBasic = OpenIndividual(AddPatient())
+        Check(F.btnSave.Enabled AndAlso F.btnPrint.Enabled, "a chart enables Save and Print")
+        WaitFor(Function() Reached(F.WebBr, "blank.jsp"), "the registry's reply")
+        Check(Not Reached(Empty.WebBr, "http"), "no registry page requested for an empty chart")
+    End Sub
+
+    Public Sub TestLocalRegistrationHandsOverToTheBatchForm()
+        AddUnsentRows()
+        Dim F As frmIRBasic = OpenIndividual(AddPatient())
+        F.btnLocal.PerformClick()
+        Check(F.IsDisposed, "the individual form closes")
+        Dim B As frmIRSend = Application.OpenForms.OfType(Of frmIRSend).Single()
+        Equal("1001|01|20261216|1|clinic01|pass01", String.Join("|", B.WJ.Chart, B.JinChal, B.Ymd, B.Saup, B.IRID, B.IRPW), "values handed over")
+        Equal(2, B.sprSend.Sheets(0).RowCount, "rows listed on the batch form")
+    End Sub
+
+    Public Sub TestExitClosesEachForm()
+        Dim F As frmIRBasic = OpenIndividual(AddPatient())
+        F.btnExit.PerformClick()
+        Dim B As frmIRSend = OpenBatch()
+        B.btnExit.PerformClick()
+        Check(F.IsDisposed AndAlso B.IsDisposed, "both forms closed")
+    End Sub
+End Module

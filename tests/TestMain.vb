@@ -56,6 +56,10 @@ Module TestMain
         Loop
     End Sub
 
+    Friend Function Reached(Browser As WebBrowser, Page As String) As Boolean
+        Return Browser.Url IsNot Nothing AndAlso Browser.Url.ToString().Contains(Page)
+    End Function
+
     Friend Sub Check(Condition As Boolean, What As String)
         If Not Condition Then Throw New Exception(What)
     End Sub
