@@ -144,9 +144,10 @@ Public Class frmIRSend
             & " FROM irinfo a, irpckind b " _
             & " WHERE  a.vcncode = b.vcncode  and a.vkind = b.vcntime and sendyon ='N' and gubun <> 'D' "
         dt = My_SELECT(myCon, SQL, WSREC.DBDir)
-        ' On an empty result the grid is cleared.
+        ' The grid is cleared first, so an empty result leaves it empty and no cell keeps a value
+        ' of an earlier list.
+        sprSend.Sheets(0).RowCount = 0
         If dt.Rows.Count = 0 Then
-            sprSend.Sheets(0).RowCount = 0
             dt = Nothing
             Exit Sub
         End If

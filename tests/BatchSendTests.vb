@@ -22,6 +22,7 @@ Module BatchSendTests
         Equal("전송 중에 오류가 발생했습니다.", Messages(0), "message")
         Equal("2001b,2002,2004,2005", Unsent(), "unsent rows")
         Equal(1, F.sprSend.Sheets(0).RowCount, "rows listed after the refusal")
+        Equal("True|20261202|2002|가나|220101-4123456|1|DTaP 2차|백신B||", RowText(F.sprSend.Sheets(0), 0), "row listed after the refusal")
     End Sub
 
     Public Sub TestBatchSendWithNothingToSend()
