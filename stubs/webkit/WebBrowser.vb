@@ -106,7 +106,7 @@ Namespace Mono.WebKit
 
         Private Sub Show(doc As A.IDocument)
             current = New Node(doc, Nothing)
-            Dim text = doc.Url & vbLf & If(doc.Body?.TextContent, "")
+            Dim text = doc.Url & vbLf & If(doc.Body Is Nothing, "", String.Join(" ", A.NodeExtensions.GetDescendants(doc.Body).OfType(Of A.IText)().Select(Function(t) t.Data)))
             For Each field In doc.QuerySelectorAll("input").OfType(Of IHtmlInputElement)()
                 text &= vbLf & field.Id & ": " & If(field.Type = "password", "***", field.Value)
             Next
@@ -115,8 +115,13 @@ Namespace Mono.WebKit
             RaiseLoadFinished(doc.Url)
         End Sub
 
+        ' Shown: Mono leaves the window of a browser hidden when its form was created in its parking
+        ' window, so it is put back into the form's window here.
+        Public Overrides Sub Activate()
+            If host.Parent IsNot Nothing Then GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("SetParent", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).Invoke(Nothing, {host.Handle, host.Parent.Handle})
+        End Sub
+
         ' Nothing to do: the text box is docked in the control, and there is no history.
-        Public Overrides Sub Activate() : End Sub
         Public Overrides Sub Deactivate() : End Sub
         Public Overrides Sub FocusIn(focus As Global.Mono.WebBrowser.FocusOption) : End Sub
         Public Overrides Sub FocusOut() : End Sub
