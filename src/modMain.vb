@@ -39,10 +39,11 @@ Module modMain
         WSREC.Setup212 = Settings("Setup212")
         WSREC.Setup213 = Settings("Setup213")
         WSREC.Setup214 = Settings("Setup214")
-        ReDim WKSREC(CInt(Settings("Saup")))
-        WKSREC(CInt(Settings("Saup"))).SangHo = Settings("SangHo")
-        WKSREC(CInt(Settings("Saup"))).Yoyangno = Settings("Yoyangno")
-        WKSREC(CInt(Settings("Saup"))).Postno = Settings("Postno")
+        Dim Saup As Integer = CInt(Settings("Saup"))
+        ReDim WKSREC(Saup)
+        WKSREC(Saup).SangHo = Settings("SangHo")
+        WKSREC(Saup).Yoyangno = Settings("Yoyangno")
+        WKSREC(Saup).Postno = Settings("Postno")
     End Sub
 
     ''' <summary>
