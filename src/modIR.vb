@@ -146,10 +146,11 @@ L0:
         tUsrData += PrefixPipe(Trim(WJ.Suname & ""))
         tUsrData += PrefixPipe(Trim(WJ.Wj10 & ""))
 
-        ' A non-empty number must have three dash-separated parts, each written as its own field.
-        ' An empty number still writes three empty fields.
+        ' A non-empty number writes its dash-separated parts as three fields, the missing ones
+        ' empty. An empty number still writes three empty fields.
         If WJ.Tel <> "" Then
             Tds = Split(WJ.Tel, "-")
+            ReDim Preserve Tds(2)
             tUsrData += PrefixPipe(Trim(Tds(0) & ""))
             tUsrData += PrefixPipe(Trim(Tds(1) & ""))
             tUsrData += PrefixPipe(Trim(Tds(2) & ""))
@@ -161,6 +162,7 @@ L0:
 
         If WJ.hpTel <> "" Then
             Tds = Split(WJ.hpTel, "-")
+            ReDim Preserve Tds(2)
             tUsrData += PrefixPipe(Trim(Tds(0) & ""))
             tUsrData += PrefixPipe(Trim(Tds(1) & ""))
             tUsrData += PrefixPipe(Trim(Tds(2) & ""))

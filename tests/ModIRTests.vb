@@ -15,6 +15,8 @@ Module ModIRTests
         Dim WJ As wjtRecord = AddPatient()
         Equal("I|2301013|1|9001012345678|12345678|예시의원|김하나|이엄마|02|123|4567|010|1234|5678|135080|강남대로 1|모|a@b.c|20261201|N|2301013" &
               "|홍의사|홍의사|예시회사(주)|서울 강남구|2301013|1|9001012345678||N", GetUsrInf(WJ, Settings("Saup"), "01", "20261216"), "patient string")
+        Exec("UPDATE wj SET tel = '0212345678', hptel = '010-12345678'")
+        Equal("0212345678|||010|12345678|", String.Join("|", Split(GetUsrInf(ReadWJ("1001"), Settings("Saup"), "01", "20261216"), "|"), 8, 6), "numbers with fewer dashes")
     End Sub
 
     Public Sub TestGetUsrInfSendsThePreviousGuardianNumber()
