@@ -312,7 +312,8 @@ Public Class frmIRBasic
 
     ''' <summary>
     ''' Writes one irinfo row per confirmed result. The row is updated if it exists, otherwise
-    ''' inserted. Both arrays are escaped in place, so the caller's arrays change too.
+    ''' inserted, with Gubun in gubun: a deletion ("D") marks the row, which the batch list leaves
+    ''' out. Both arrays are escaped in place, so the caller's arrays change too.
     ''' </summary>
     Private Sub SaveUsrData(ByRef UsrInfs() As String, ByRef VcnInfs() As String, ByVal Gubun As String)
         Dim strSql As String = " SELECT count(*) as 'iCount' FROM irinfo "
@@ -388,6 +389,7 @@ Public Class frmIRBasic
             strSql = strSql & " ,unit = '" & Trim(VcnInfs(16) & "") & "' "                  '백신1회투여량
             strSql = strSql & " ,sendyon = '" & Trim("Y") & "' "                            'IR전송여부
             strSql = strSql & " ,revcnyon = '" & Trim(VcnInfs(33) & "") & "' "              '재접종
+            strSql = strSql & " ,gubun = '" & Trim(Gubun) & "' "
             ' Characters 8 to 12 of WJ.Jumin being all zeros adds the prev_ copies of pperid,
             ' babygubun and hperid.
             If Trim(Mid(WJ.Jumin, 8, 5)) = "00000" Then
@@ -403,7 +405,7 @@ Public Class frmIRBasic
             ' for one.
             strSql = strSql & " chart, jdate, jinchal, Pperid, pname, hperid, hname, rela, ptelno1, ptelno2, ptelno3, plno, padd1, padd2, email, write_gcode, "
             strSql = strSql & " mphone1, mphone2, mphone3, Hospi_name, babygubun, birthday, last_update, pinfousedyon, vcnCode, vDate, vKind, vaCode, vendorCode, "
-            strSql = strSql & " lotNo, lopPerid, aName, aMethod, aPart, Volumn, p_Age, p_Month, Doctor_name, BillYon, vaName, VendorName, Unit, sendYon, revcnyon "
+            strSql = strSql & " lotNo, lopPerid, aName, aMethod, aPart, Volumn, p_Age, p_Month, Doctor_name, BillYon, vaName, VendorName, Unit, sendYon, revcnyon, gubun "
             ' The column list and the value list must add the three prev_ columns under the same
             ' condition. Otherwise the column and value counts differ and the statement fails.
             If Mid(Trim(WJ.Jumin), 8, 5) = "00000" Then
@@ -418,7 +420,7 @@ Public Class frmIRBasic
             strSql = strSql & " '" & Trim(VcnInfs(7)) & "', '" & Trim(VcnInfs(6)) & "', '" & Trim(VcnInfs(12)) & "', '" & Trim(VcnInfs(14)) & "', '" & Trim(VcnInfs(10)) & "', "
             strSql = strSql & " '" & Trim(VcnInfs(11)) & "', '" & Trim(VcnInfs(23)) & "', '" & Trim(VcnInfs(17)) & "', '" & Trim(VcnInfs(18)) & "', '" & Trim(VcnInfs(19)) & "', "
             strSql = strSql & " '" & Trim(VcnInfs(20)) & "', '" & Trim(VcnInfs(21)) & "', '" & Trim(VcnInfs(24)) & "', '" & Trim(VcnInfs(22)) & "', '" & Trim(VcnInfs(13)) & "', "
-            strSql = strSql & " '" & Trim(VcnInfs(15)) & "', '" & Trim(VcnInfs(16)) & "', '" & Trim("Y") & "', '" & Trim(VcnInfs(33)) & "' "
+            strSql = strSql & " '" & Trim(VcnInfs(15)) & "', '" & Trim(VcnInfs(16)) & "', '" & Trim("Y") & "', '" & Trim(VcnInfs(33)) & "', '" & Trim(Gubun) & "' "
             If Trim(Mid(WJ.Jumin, 8, 5)) = "00000" Then
                 strSql = strSql & " , '" & Trim(UsrInfs(1)) & "', '" & Trim(UsrInfs(2)) & "', '" & Trim(UsrInfs(3)) & "' "
             End If

@@ -17,6 +17,11 @@ Module RegistryTests
         F.btnSave.PerformClick()
         WaitFor(Function() Messages.Count = 2, "the second registration message")
         Equal(Expected, SavedRow(), "irinfo row after the update")
+        ' A reply that confirms the deletion (action code D, result 0) of this vaccination.
+        GetType(frmIRBasic).GetMethod("UpdateUsrVcnInf", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(F,
+            {"I|2301013|1|9001012345678" & StrDup(25, "|"), "D|2301013|1|9001012345678|12345678|V01|1|20261216" & StrDup(27, "|") & "0"})
+        Equal("예방접종 삭제가 완료되었습니다.", Messages(2), "message of a deletion reply")
+        Equal("D", Rows("SELECT gubun FROM irinfo")(0)!gubun, "row marked by the deletion reply")
     End Sub
 
     Public Sub TestRefusedRepliesLeaveIrinfoUntouched()
