@@ -408,7 +408,7 @@ Public Class frmIRBasic
             strSql = strSql & " lotNo, lopPerid, aName, aMethod, aPart, Volumn, p_Age, p_Month, Doctor_name, BillYon, vaName, VendorName, Unit, sendYon, revcnyon, gubun "
             ' The column list and the value list must add the three prev_ columns under the same
             ' condition. Otherwise the column and value counts differ and the statement fails.
-            If Mid(Trim(WJ.Jumin), 8, 5) = "00000" Then
+            If Trim(Mid(WJ.Jumin, 8, 5)) = "00000" Then
                 strSql = strSql & " ,prev_pperid, prev_babygubun, prev_hperid "
             End If
             strSql = strSql & " ) VALUES ( "
