@@ -15,8 +15,8 @@ Public Class frmIRSend
     Friend Ymd As String
     Dim FormLoadChk As Boolean = False
     ''' <summary>
-    ''' One entry per unsent record, holding the patient and vaccination strings sent to the
-    ''' registry page.
+    ''' One entry per record ticked in the list, holding the patient and vaccination strings sent
+    ''' to the registry page.
     ''' </summary>
     Private UVI() As UsrVcnInfo
     Private uCnt As Integer
@@ -139,8 +139,8 @@ Public Class frmIRSend
         Dim SQL As String
         Dim dt As DataTable
         ' The join hides rows with no matching irpckind entry (vcncode and vcntime). Rows marked
-        ' gubun D are also excluded.
-        SQL = " SELECT  vdate, chart, pname, pperid, babygubun, vcnname, vaname, hname, hperid " _
+        ' gubun D are also excluded. Each row is read whole, for Connect to send.
+        SQL = " SELECT  a.*, vcnname " _
             & " FROM irinfo a, irpckind b " _
             & " WHERE  a.vcncode = b.vcncode  and a.vkind = b.vcntime and sendyon ='N' and gubun <> 'D' "
         dt = My_SELECT(myCon, SQL, WSREC.DBDir)
@@ -188,23 +188,24 @@ Public Class frmIRSend
     End Sub
 
     Private Sub Connect()
-        Dim SQL As String
-        Dim dt As DataTable
+        Dim dt As New List(Of DataRow)
         Dim dR As DataRow
         Dim i As Integer
 
-        ' Rows are read from the table, not from the grid or its check boxes. There is no join or
-        ' gubun filter here, so this set can differ from what ListLoad shows.
-        SQL = " SELECT * FROM  irinfo  WHERE sendyon ='N' ORDER BY chart, Vdate "
-        dt = My_SELECT(myCon, SQL, WSREC.DBDir)
+        ' The rows ticked in the list are sent, in its order. Each check cell's tag holds the row.
+        With sprSend.Sheets(0)
+            For r As Integer = 0 To .RowCount - 1
+                If .Cells(r, .Columns("C").Index).Value = True Then dt.Add(.Cells(r, .Columns("C").Index).Tag)
+            Next
+        End With
 
-        If dt.Rows.Count = 0 Then
+        If dt.Count = 0 Then
             dt = Nothing
             Msg("전송할 자료가 없습니다.", MessageBoxButtons.OK, 1, "")
             Return
         Else
             i = 0
-            For Each dR In dt.Rows
+            For Each dR In dt
                 ' The array grows by one per row, so UBound(UVI) equals the row count minus one.
                 ReDim Preserve UVI(i)
                 With UVI(i)

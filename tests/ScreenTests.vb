@@ -27,6 +27,10 @@ Module ScreenTests
         Return F
     End Function
 
+    Friend Sub Click(F As frmIRSend, Header As Boolean, Row As Integer, Column As Integer)
+        GetType(frmIRSend).GetMethod("sprSend_CellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {F.sprSend, New CellClickEventArgs(MouseButtons.Left, Header, Row, Column)})
+    End Sub
+
     Friend Function RowText(Sheet As SheetView, Row As Integer) As String
         Return String.Join("|", Enumerable.Range(0, Sheet.ColumnCount).Select(Function(C) Sheet.Cells(Row, C).Value & ""))
     End Function
@@ -43,13 +47,12 @@ Module ScreenTests
         AddUnsentRows()
         Dim F As frmIRSend = OpenBatch()
         Dim Sheet As SheetView = F.sprSend.Sheets(0)
-        Dim Click = Sub(Header As Boolean, Row As Integer, Column As Integer) GetType(frmIRSend).GetMethod("sprSend_CellClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {F.sprSend, New CellClickEventArgs(MouseButtons.Left, Header, Row, Column)})
-        Click(False, 0, 0)
-        Click(False, 1, 0)
+        Click(F, False, 0, 0)
+        Click(F, False, 1, 0)
         Equal("False|False", Sheet.Cells(0, 0).Value & "|" & Sheet.Cells(1, 0).Value, "ticks after a click on each row's C cell")
-        Click(True, 0, 0)
+        Click(F, True, 0, 0)
         Equal("True|True", Sheet.Cells(0, 0).Value & "|" & Sheet.Cells(1, 0).Value, "ticks after a click on header C")
-        Click(True, 0, 3)
+        Click(F, True, 0, 3)
         Equal("True|20261202|2002|가나|220101-4123456|1|DTaP 2차|백신B||", RowText(Sheet, 0), "first row sorted by name")
         Equal("2001", Sheet.Cells(1, 0).Tag("chart"), "source row moved with its row")
     End Sub
