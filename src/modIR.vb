@@ -373,8 +373,8 @@ L0:
     ''' <summary>
     ''' The doctor name is written twice, then a fixed company name.
     ''' </summary>
-    Friend Sub BaseInfoSet2(ByRef SendData As String, JinCahl As String, Ymd As String)
-        Dim tDoctor As String = DoctorName(JinCahl, Ymd)
+    Friend Sub BaseInfoSet2(ByRef SendData As String, JinChal As String, Ymd As String)
+        Dim tDoctor As String = DoctorName(JinChal, Ymd)
         SendData += PrefixPipe(Trim(tDoctor & ""))
         SendData += PrefixPipe(Trim(tDoctor & ""))
         SendData += PrefixPipe(Trim("예시회사(주)"))
