@@ -139,11 +139,11 @@ Public Class frmIRBasic
     Private Function GetVcnInf() As String
         '사용자정보
         Dim ReturnValue As String = ""
-        Dim Edu As String = Nothing
-        Dim Pperid As String = Nothing
-        Dim Hperid As String = Nothing
-        Dim BirthDay As String = Nothing
-        Dim BabyGubun As String = Nothing
+        Dim PSuJumin As String = Nothing
+        Dim PGubun As String = Nothing
+        Dim PHJumin As String = Nothing
+        Dim SuJumin As String = Nothing
+        Dim Gubun As String = Nothing
         Dim strVcnCode As String
         Dim dt As DataTable
 
@@ -159,7 +159,7 @@ Public Class frmIRBasic
             Next
         End If
 
-        Call BaseInfoSet1(WJ, Edu, Pperid, Hperid, BirthDay, BabyGubun, "", ReturnValue, Saup)  '대상자기본정보
+        Call BaseInfoSet1(WJ, PSuJumin, PGubun, PHJumin, SuJumin, Gubun, "", ReturnValue, Saup)  '대상자기본정보
 
         ' Only one lot row is used per YsCode.
         strSql = " SELECT * FROM irlotno WHERE usrcode = '" & MySqlHelper.EscapeString(YsCode & "") & "' LIMIT 1 "
@@ -249,20 +249,20 @@ Public Class frmIRBasic
 
             BaseInfoSet2(ReturnValue, Jinchal, Ymd)
 
-            ' A non-empty Pperid replaces BabyGubun before BaseInfoSet3 is called.
-            If Pperid <> "" Then
-                BabyGubun = Pperid
+            ' The previous visit's birth type, when there is one, replaces the current one.
+            If PGubun <> "" Then
+                Gubun = PGubun
             End If
 
-            Dim fHperid As String
-            ' Hperid falls back to WJ.Wj9 when it is empty.
-            If Hperid <> "" Then
-                fHperid = Hperid
+            Dim HJumin As String
+            ' The guardian number is the previous visit's, or WJ.Wj9 when that is empty.
+            If PHJumin <> "" Then
+                HJumin = PHJumin
             Else
-                fHperid = WJ.Wj9
+                HJumin = WJ.Wj9
             End If
 
-            BaseInfoSet3(WJ, BirthDay, BabyGubun, fHperid, ReturnValue)
+            BaseInfoSet3(WJ, SuJumin, Gubun, HJumin, ReturnValue)
 
             ReturnValue = ReturnValue & PrefixPipe(Trim(WKSREC(CInt(Saup)).Yoyangno & ""))          '41<요양기관>
             ReturnValue = ReturnValue & PrefixPipe(Trim(strVcnCode & ""))      '42<백신접종코드>
