@@ -11,7 +11,7 @@ Public Class frmIRBasic
     Friend Jinchal As String            '진찰구분
     Friend Ymd As String                'ClickDay
     Friend TelNum As String             '대표전화
-    Friend HPNuml As String             '대표휴대전화
+    Friend HPNum As String              '대표휴대전화
     Friend Nai As String                '접종차수
     Friend RECODE As String             '자료구분
     Friend UserName As String           '기관담당자
@@ -179,7 +179,7 @@ Public Class frmIRBasic
             ReturnValue = ReturnValue & PrefixPipe(Trim(Ymd))           '2<접종일자>
             ' Saup must convert to an integer that indexes WKSREC. The same lookup is repeated for
             ' every institution field below.
-            ReturnValue = ReturnValue & PrefixPipe(Trim(WKSREC(CInt(Saup)).Sangho))         '3<접종기관>
+            ReturnValue = ReturnValue & PrefixPipe(Trim(WKSREC(CInt(Saup)).SangHo))         '3<접종기관>
             ReturnValue = ReturnValue & PrefixPipe(Trim(Replace(WKSREC(CInt(Saup)).Postno, "-", "")))    '4<우편번호>
             ReturnValue = ReturnValue & PrefixPipe(Trim(dt.Rows(0).Item("lotno") & ""))      '5<백신제조번호>
             ReturnValue = ReturnValue & PrefixPipe(Trim(dt.Rows(0).Item("lopperid") & ""))   '7<유통기한>
@@ -201,7 +201,7 @@ Public Class frmIRBasic
                         ReturnValue = ReturnValue & PrefixPipe(strVcnCode & "")                         '0<백신코드>
                         ReturnValue = ReturnValue & PrefixPipe(Chasu & "")                                        '1<접종차수>
                         ReturnValue = ReturnValue & PrefixPipe(Ymd & "")                            '2<접종일자>
-                        ReturnValue = ReturnValue & PrefixPipe(WKSREC(CInt(Saup)).Sangho & "") '3<접종기관>
+                        ReturnValue = ReturnValue & PrefixPipe(WKSREC(CInt(Saup)).SangHo & "") '3<접종기관>
                         ReturnValue = ReturnValue & PrefixPipe(Replace(WKSREC(CInt(Saup)).Postno, "-", ""))    '4<우편번호>
                         ReturnValue = ReturnValue & "|"                                                                    '5<>
                         ReturnValue = ReturnValue & "|"                                                                    '6<>
@@ -219,7 +219,7 @@ Public Class frmIRBasic
                 ReturnValue = ReturnValue & "|"                                                                      '0<백신코드>
                 ReturnValue = ReturnValue & PrefixPipe(Trim(Chasu & ""))                                        '1<접종차수>
                 ReturnValue = ReturnValue & PrefixPipe(Trim(Ymd & ""))                            '2<접종일자>
-                ReturnValue = ReturnValue & PrefixPipe(Trim(WKSREC(CInt(Saup)).Sangho & "")) '3<접종기관>
+                ReturnValue = ReturnValue & PrefixPipe(Trim(WKSREC(CInt(Saup)).SangHo & "")) '3<접종기관>
                 ReturnValue = ReturnValue & PrefixPipe(Replace(WKSREC(CInt(Saup)).Postno, "-", ""))    '4<우편번호>
                 ReturnValue = ReturnValue & "|"                                                                    '5<>
                 ReturnValue = ReturnValue & "|"                                                                    '6<>
