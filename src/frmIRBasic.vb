@@ -245,7 +245,7 @@ Public Class frmIRBasic
             ReturnValue = ReturnValue & PrefixPipe(Trim(iCal & ""))                '25<>
             ReturnValue = ReturnValue & PrefixPipe(Trim(X & ""))                '26<>
 
-            ReturnValue = ReturnValue & PrefixPipe(Trim(0 & ""))                '27<>
+            ReturnValue = ReturnValue & PrefixPipe("0")                         '27<>
 
             BaseInfoSet2(ReturnValue, Jinchal, Ymd)
 
@@ -387,7 +387,7 @@ Public Class frmIRBasic
             strSql = strSql & " ,vaname = '" & Trim(VcnInfs(13) & "") & "' "                '백신약품명
             strSql = strSql & " ,vendorname = '" & Trim(VcnInfs(15) & "") & "' "            '백신제조사명
             strSql = strSql & " ,unit = '" & Trim(VcnInfs(16) & "") & "' "                  '백신1회투여량
-            strSql = strSql & " ,sendyon = '" & Trim("Y") & "' "                            'IR전송여부
+            strSql = strSql & " ,sendyon = 'Y' "                                            'IR전송여부
             strSql = strSql & " ,revcnyon = '" & Trim(VcnInfs(33) & "") & "' "              '재접종
             strSql = strSql & " ,gubun = '" & Trim(Gubun) & "' "
             ' Characters 8 to 12 of WJ.Jumin being all zeros adds the prev_ copies of pperid,
@@ -420,7 +420,7 @@ Public Class frmIRBasic
             strSql = strSql & " '" & Trim(VcnInfs(7)) & "', '" & Trim(VcnInfs(6)) & "', '" & Trim(VcnInfs(12)) & "', '" & Trim(VcnInfs(14)) & "', '" & Trim(VcnInfs(10)) & "', "
             strSql = strSql & " '" & Trim(VcnInfs(11)) & "', '" & Trim(VcnInfs(23)) & "', '" & Trim(VcnInfs(17)) & "', '" & Trim(VcnInfs(18)) & "', '" & Trim(VcnInfs(19)) & "', "
             strSql = strSql & " '" & Trim(VcnInfs(20)) & "', '" & Trim(VcnInfs(21)) & "', '" & Trim(VcnInfs(24)) & "', '" & Trim(VcnInfs(22)) & "', '" & Trim(VcnInfs(13)) & "', "
-            strSql = strSql & " '" & Trim(VcnInfs(15)) & "', '" & Trim(VcnInfs(16)) & "', '" & Trim("Y") & "', '" & Trim(VcnInfs(33)) & "', '" & Trim(Gubun) & "' "
+            strSql = strSql & " '" & Trim(VcnInfs(15)) & "', '" & Trim(VcnInfs(16)) & "', 'Y', '" & Trim(VcnInfs(33)) & "', '" & Trim(Gubun) & "' "
             If Trim(Mid(WJ.Jumin, 8, 5)) = "00000" Then
                 strSql = strSql & " , '" & Trim(UsrInfs(1)) & "', '" & Trim(UsrInfs(2)) & "', '" & Trim(UsrInfs(3)) & "' "
             End If

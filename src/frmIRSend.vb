@@ -338,7 +338,7 @@ Public Class frmIRSend
             ' be registered. Any other value shows the error, reloads the list and skips the
             ' vaccination part.
             Select Case strUsr(28)
-                Case CStr(0)  '정상적으로 등록가능
+                Case "0"  '정상적으로 등록가능
                     SaveUsrData(strUsr)
                 Case Else
                     Msg("전송 중에 오류가 발생했습니다.", MessageBoxButtons.OK, 1, "")
@@ -353,9 +353,9 @@ Public Class frmIRSend
             ' error. Any other value neither saves nor reports, and the function still returns
             ' True.
             Select Case strVcn(34)
-                Case CStr(0)
+                Case "0"
                     SaveVcnData(strVcn)
-                Case CStr(1)
+                Case "1"
                     Msg("전송 중에 오류가 발생했습니다.", MessageBoxButtons.OK, 1, "")
                     ListLoad()
                     Return False
@@ -472,7 +472,7 @@ Public Class frmIRSend
         WherE &= " AND vcncode = '" & Trim(Vcninfs(5)) & "' AND vdate = '" & Trim(Vcninfs(7)) & "' "
         ' Only a 7-character pperid adds the guardian and twin columns to the match, in contrast
         ' to the 13-character rule for patients.
-        If Trim(Len(Vcninfs(1))) = 7 Then
+        If Len(Vcninfs(1)) = 7 Then
             WherE &= " AND hperid = '" & Trim(Vcninfs(3)) & "' AND babygubun = '" & Trim(Vcninfs(2)) & "' "
         End If
         SQL &= WherE
@@ -504,7 +504,7 @@ Public Class frmIRSend
             SQL &= ", Write_gCode = '" & Trim(Vcninfs(4)) & "' "
             ' Setting sendyon to Y is what drops the record from the unsent lists in ListLoad and
             ' Connect.
-            SQL &= ", sendyon = '" & Trim("Y") & "' "
+            SQL &= ", sendyon = 'Y' "
             SQL &= ", revcnyon = '" & Trim(Vcninfs(33)) & "' "
             SQL &= WherE
         Else
@@ -536,7 +536,7 @@ Public Class frmIRSend
             SQL &= " '" & Trim(Vcninfs(15)) & "', "
             SQL &= " '" & Trim(Vcninfs(16)) & "', "
             SQL &= " '" & Trim(Vcninfs(4)) & "', "
-            SQL &= " '" & Trim("Y") & "', "
+            SQL &= " 'Y', "
             SQL &= " '" & Trim(Vcninfs(33)) & "' ) "
         End If
         My_EXECUTE(myCon, SQL, WSREC.DBDir)

@@ -177,7 +177,7 @@ L0:
         tUsrData += PrefixPipe(Trim(tRelation & ""))
         tUsrData += PrefixPipe(Trim(WJ.Email & ""))
         tUsrData += PrefixPipe(Trim(WJ.Lymd & ""))
-        tUsrData += PrefixPipe(Trim("N"))
+        tUsrData += PrefixPipe("N")
         tUsrData += PrefixPipe(Trim(WJ.BirthDay & ""))
 
         BaseInfoSet2(tUsrData, Jinchal, Ymd)
@@ -377,7 +377,7 @@ L0:
         Dim tDoctor As String = DoctorName(JinChal, Ymd)
         SendData += PrefixPipe(Trim(tDoctor & ""))
         SendData += PrefixPipe(Trim(tDoctor & ""))
-        SendData += PrefixPipe(Trim("예시회사(주)"))
+        SendData += PrefixPipe("예시회사(주)")
 
     End Sub
 
