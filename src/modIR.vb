@@ -222,14 +222,12 @@ L0:
         End If
 
         Dim tY As String = Left(Ymd, 4)
-        Dim tMd As String = Mid(Ymd, 5, 4)
 
         ' The 7th character picks the century of the two-digit year. With "5801011", G is "1", so
         ' the year is 1958, and a Ymd in 2023 gives 65, which is "Y".
         Dim G As String = Mid(Jumin, 7, 1)
         Dim tYY As String = Left(Jumin, 2)
-        Dim tMmdd As String = Mid(Jumin, 3, 4)
-        Dim tYmd As String
+        Dim tAge As Integer
         Select Case Trim(G)
             Case "0", "9"
                 tYY = "18" & tYY
@@ -246,9 +244,8 @@ L0:
                 tYY = "19" & tYY
         End Select
 
-        ' tYmd is a String, so the later >= 65 test relies on Option Strict Off conversion.
-        tYmd = (CInt(tY) - CInt(tYY))
-        If tYmd >= 65 Then
+        tAge = CInt(tY) - CInt(tYY)
+        If tAge >= 65 Then
             Return "Y"
         Else
             Return "N"
