@@ -188,24 +188,24 @@ Public Class frmIRSend
     End Sub
 
     Private Sub Connect()
-        Dim dt As New List(Of DataRow)
+        Dim TickedRows As New List(Of DataRow)
         Dim dR As DataRow
         Dim i As Integer
 
         ' The rows ticked in the list are sent, in its order. Each check cell's tag holds the row.
         With sprSend.Sheets(0)
             For r As Integer = 0 To .RowCount - 1
-                If .Cells(r, .Columns("C").Index).Value = True Then dt.Add(.Cells(r, .Columns("C").Index).Tag)
+                If .Cells(r, .Columns("C").Index).Value = True Then TickedRows.Add(.Cells(r, .Columns("C").Index).Tag)
             Next
         End With
 
-        If dt.Count = 0 Then
-            dt = Nothing
+        If TickedRows.Count = 0 Then
+            TickedRows = Nothing
             Msg("전송할 자료가 없습니다.", MessageBoxButtons.OK, 1, "")
             Return
         Else
             i = 0
-            For Each dR In dt
+            For Each dR In TickedRows
                 ' The array grows by one per row, so UBound(UVI) equals the row count minus one.
                 ReDim Preserve UVI(i)
                 With UVI(i)
@@ -216,7 +216,7 @@ Public Class frmIRSend
             Next
             ' Resetting uCnt to 0 starts sending at the first record.
             uCnt = 0
-            dt = Nothing
+            TickedRows = Nothing
 
             SendData()
         End If
@@ -228,7 +228,7 @@ Public Class frmIRSend
     ''' reads the reply by position (1 = pperid, 6 = pname, 24 = padd1, 28 = status), so reordering
     ''' here needs matching index changes there.
     ''' </summary>
-    Private Function GetUserInfo(dR As DataRow)
+    Private Function GetUserInfo(dR As DataRow) As String
         Dim USrInfo As String
 
         USrInfo = "I"
@@ -370,7 +370,7 @@ Public Class frmIRSend
         Dim SQL As String
         Dim dt As DataTable
         Dim ic As Integer
-        Dim WherE As String
+        Dim Where As String
 
         ' Every field is escaped before use, because the values are concatenated into the SQL text
         ' below.
@@ -382,12 +382,12 @@ Public Class frmIRSend
         ' A 13-character pperid is matched on its own. Shorter ids also need hperid and babygubun
         ' to tell records apart.
         If Len(UsrInfs(1)) = 13 Then
-            WherE = " WHERE pperid = '" & Trim(UsrInfs(1)) & "' "
+            Where = " WHERE pperid = '" & Trim(UsrInfs(1)) & "' "
         Else
-            WherE = " WHERE pperid = '" & Trim(UsrInfs(1)) & "' AND hperid = '" & Trim(UsrInfs(3)) & "' AND babygubun = '" & Trim(UsrInfs(2)) & "' "
+            Where = " WHERE pperid = '" & Trim(UsrInfs(1)) & "' AND hperid = '" & Trim(UsrInfs(3)) & "' AND babygubun = '" & Trim(UsrInfs(2)) & "' "
         End If
-        If WherE <> "" Then
-            SQL &= WherE
+        If Where <> "" Then
+            SQL &= Where
         End If
         dt = My_SELECT(myCon, SQL, WSREC.DBDir)
         ic = CInt(dt.Rows(0).Item("iCount"))
@@ -421,7 +421,7 @@ Public Class frmIRSend
             SQL &= " ,Pinfousedyon = '" & Trim(UsrInfs(19)) & "' "
             SQL &= " ,Aname = '" & Trim(UsrInfs(21)) & "' "
             SQL &= " ,Doctor_name = '" & Trim(UsrInfs(22)) & "' "
-            SQL &= WherE
+            SQL &= Where
         Else
             ' Reached only when no row matched. REPLACE then inserts, or overwrites a row that
             ' clashes on a unique key.
@@ -461,21 +461,21 @@ Public Class frmIRSend
         Dim SQL As String
         Dim dt As DataTable
         Dim ic As Integer
-        Dim WherE As String
+        Dim Where As String
 
         For k As Integer = 0 To UBound(Vcninfs)
             Vcninfs(k) = MySqlHelper.EscapeString(Vcninfs(k))
         Next
 
         SQL = " SELECT count(*) AS 'iCount' FROM irinfo "
-        WherE = " WHERE pperid = '" & Trim(Vcninfs(1)) & "' "
-        WherE &= " AND vcncode = '" & Trim(Vcninfs(5)) & "' AND vdate = '" & Trim(Vcninfs(7)) & "' "
+        Where = " WHERE pperid = '" & Trim(Vcninfs(1)) & "' "
+        Where &= " AND vcncode = '" & Trim(Vcninfs(5)) & "' AND vdate = '" & Trim(Vcninfs(7)) & "' "
         ' Only a 7-character pperid adds the guardian and twin columns to the match, in contrast
         ' to the 13-character rule for patients.
         If Len(Vcninfs(1)) = 7 Then
-            WherE &= " AND hperid = '" & Trim(Vcninfs(3)) & "' AND babygubun = '" & Trim(Vcninfs(2)) & "' "
+            Where &= " AND hperid = '" & Trim(Vcninfs(3)) & "' AND babygubun = '" & Trim(Vcninfs(2)) & "' "
         End If
-        SQL &= WherE
+        SQL &= Where
         dt = My_SELECT(myCon, SQL, WSREC.DBDir)
         ic = CInt(dt.Rows(0).Item("iCount"))
         dt = Nothing
@@ -506,7 +506,7 @@ Public Class frmIRSend
             ' Connect.
             SQL &= ", sendyon = 'Y' "
             SQL &= ", revcnyon = '" & Trim(Vcninfs(33)) & "' "
-            SQL &= WherE
+            SQL &= Where
         Else
             SQL = " REPLACE INTO irinfo( "
             SQL &= " pPerID, hPerID, vcnCode, vDate, vKind, vaCode, vendorCode, lotNo, lopPerID, aName, aMethod, aPart, Volumn, "
