@@ -91,9 +91,9 @@ Public Class frmIRSend
             Else
                 With sender.Sheets(0)
                     If .RowCount = 0 Then Exit Sub
-                    If e.Column = .columns("C").index Then
+                    If e.Column = .Columns("C").Index Then
                         ' This flips the check box of the clicked row.
-                        .Cells(e.Row, 0).Value = IIf(.Cells(e.Row, .columns("C").index).Value = True, False, True)
+                        .Cells(e.Row, .Columns("C").Index).Value = IIf(.Cells(e.Row, .Columns("C").Index).Value = True, False, True)
                     End If
                 End With
             End If
